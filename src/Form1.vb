@@ -67,16 +67,16 @@ Public Class Form1
                             setValue(9)
                             Try
                                 ' Tries HTTPS first. On any failure both test files are fetched
-                                ' again over HTTP.
+                                ' again over HTTP. Both overwrite the copies of the last run.
                                 Try
-                                    My.Computer.Network.DownloadFile("https://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest1.tmp")
+                                    My.Computer.Network.DownloadFile("https://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest1.tmp", "", "", False, 100000, True)
                                     setValue(10)
-                                    My.Computer.Network.DownloadFile("https://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest2.tmp")
+                                    My.Computer.Network.DownloadFile("https://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest2.tmp", "", "", False, 100000, True)
                                     setValue(11)
                                 Catch ex As Exception
-                                    My.Computer.Network.DownloadFile("http://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest1.tmp")
+                                    My.Computer.Network.DownloadFile("http://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest1.tmp", "", "", False, 100000, True)
                                     setValue(10)
-                                    My.Computer.Network.DownloadFile("http://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest2.tmp")
+                                    My.Computer.Network.DownloadFile("http://test.downloads.example/test", System.IO.Path.GetTempPath & "\downloadtest2.tmp", "", "", False, 100000, True)
                                     setValue(11)
                                 End Try
                             Catch ex As Exception
