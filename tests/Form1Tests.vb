@@ -59,6 +59,16 @@ Public Class Form1Tests
         PumpUntil(Function() shown.Any(Function(m) m.StartsWith(untilTitle & ": ")))
     End Sub
 
+    ''' <summary>Downloads while the stand-in's flag file (stubs/server.sh) is there.</summary>
+    Private Sub DownloadWhileFlagged(flag As String, untilTitle As String)
+        File.WriteAllText(StandIn & flag, "")
+        Try
+            Download(untilTitle)
+        Finally
+            File.Delete(StandIn & flag)
+        End Try
+    End Sub
+
     Private Shared Sub AnswerPings(answer As Boolean)
         File.WriteAllText("/proc/sys/net/ipv4/icmp_echo_ignore_all", If(answer, "0", "1"))
     End Sub
@@ -122,27 +132,18 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub TestFileFailingOverHttpsIsFetchedOverHttp()
+        ' Copies of an earlier run would match even when neither download worked.
         For Each copy In {"downloadtest1.tmp", "downloadtest2.tmp"}
             File.Delete(Path.Combine(Path.GetTempPath(), copy))
         Next
-        File.WriteAllText(StandIn & "no-https-test-on", "")
-        Try
-            Download("Download is done!")
-        Finally
-            File.Delete(StandIn & "no-https-test-on")
-        End Try
+        DownloadWhileFlagged("no-https-test-on", "Download is done!")
         Assert.Equal({"Download is done!: Download is done!"}, shown)
         Assert.Equal(File.ReadAllBytes(archive), File.ReadAllBytes(installPath))
     End Sub
 
     <Fact>
     Public Sub DifferingTestFilesStopWithTheServerError()
-        File.WriteAllText(StandIn & "differ", "")
-        Try
-            Download("Server error in application!")
-        Finally
-            File.Delete(StandIn & "differ")
-        End Try
+        DownloadWhileFlagged("differ", "Server error in application!")
         Assert.Single(shown)
         Assert.StartsWith("Server error in application!: Server error;", shown(0))
         Assert.False(File.Exists(installPath))
