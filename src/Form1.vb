@@ -10,6 +10,17 @@ Public Class Form1
         ProgressBar1.Value = index
     End Sub
 
+    ''' <summary>
+    ''' Pings one host. A network that is down, or a name that doesn't resolve, counts as no answer.
+    ''' </summary>
+    Function pingHost(ByVal host As String, ByVal timeout As Integer) As Boolean
+        Try
+            Return My.Computer.Network.Ping(host, timeout)
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
     Sub connecting_error()
         setValue(ProgressBar1.Minimum)
         Try
@@ -31,13 +42,13 @@ Public Class Form1
 
         ' And does not short-circuit, so all three hosts are pinged even after one fails. This
         ' first round failing resets the bar and retries without counting a try.
-        If My.Computer.Network.Ping("tmp.downloads.example", My.Settings.timeout1) And My.Computer.Network.Ping("test.downloads.example", My.Settings.timeout1) And My.Computer.Network.Ping("downloads.example", My.Settings.timeout1) Then
+        If pingHost("tmp.downloads.example", My.Settings.timeout1) And pingHost("test.downloads.example", My.Settings.timeout1) And pingHost("downloads.example", My.Settings.timeout1) Then
 
             ' Each of the four rounds pings all hosts with its own timeout setting, and every
             ' round must pass. Later rounds count a try through connecting_error.
-            If My.Computer.Network.Ping("tmp.downloads.example", My.Settings.timeout2) And My.Computer.Network.Ping("test.downloads.example", My.Settings.timeout2) And My.Computer.Network.Ping("downloads.example", My.Settings.timeout2) Then
-                If My.Computer.Network.Ping("tmp.downloads.example", My.Settings.timeout3) And My.Computer.Network.Ping("test.downloads.example", My.Settings.timeout3) And My.Computer.Network.Ping("downloads.example", My.Settings.timeout3) Then
-                    If My.Computer.Network.Ping("tmp.downloads.example", My.Settings.timeout4) And My.Computer.Network.Ping("test.downloads.example", My.Settings.timeout4) And My.Computer.Network.Ping("downloads.example", My.Settings.timeout4) Then
+            If pingHost("tmp.downloads.example", My.Settings.timeout2) And pingHost("test.downloads.example", My.Settings.timeout2) And pingHost("downloads.example", My.Settings.timeout2) Then
+                If pingHost("tmp.downloads.example", My.Settings.timeout3) And pingHost("test.downloads.example", My.Settings.timeout3) And pingHost("downloads.example", My.Settings.timeout3) Then
+                    If pingHost("tmp.downloads.example", My.Settings.timeout4) And pingHost("test.downloads.example", My.Settings.timeout4) And pingHost("downloads.example", My.Settings.timeout4) Then
                         Form2.Close()
                         Try
                             setValue(1)
@@ -96,6 +107,8 @@ Public Class Form1
                                 setValue(15)
                             Else
                                 MsgBox("Server error; Help Email: webmaster@test.downloads.example; Test file=http://test.downloads.example/test or https://test.downloads.example/test; Download getContent.zip=http://test.downloads.example/scriptFiles/getContent.zip or http://test.downloads.example/scriptFiles/getContent.zip", MsgBoxStyle.OkOnly, "Server error in application!")
+                                Timer2.Stop()
+                                Button1.Enabled = True
                                 Exit Sub
                             End If
 
@@ -122,6 +135,9 @@ Public Class Form1
                             setValue(20)
                         Catch ex As Exception
                             MsgBox(ex.Message.ToString())
+                            Timer2.Stop()
+                            Button1.Enabled = True
+                            Exit Sub
                         End Try
                     Else
                         connecting_error()
@@ -155,9 +171,9 @@ Public Class Form1
     End Sub
 
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
-        ' Runs every 1000 ms from the start of Timer1_Tick until the download finishes. The ping
-        ' result is discarded.
-        My.Computer.Network.Ping("downloads.example", 1000)
+        ' Runs every 1000 ms from the start of Timer1_Tick until the download finishes or stops.
+        ' The ping result is discarded.
+        pingHost("downloads.example", 1000)
     End Sub
 
     Private Sub Timer3_Tick(sender As Object, e As EventArgs)

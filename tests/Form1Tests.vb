@@ -131,6 +131,26 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub HostNamesThatDoNotResolveAreRetriedUntilTheyDo()
+        ' The stand-in's hosts file (stubs/server.sh); without the three names, pings throw.
+        Const hostsFile = "/etc/netns/getcontent/hosts"
+        Dim hosts = File.ReadAllText(hostsFile)
+        Try
+            File.WriteAllText(hostsFile, "127.0.0.1 localhost" & vbLf)
+            form.Button1.PerformClick()
+            Dim retried = Date.Now.AddSeconds(3)
+            PumpUntil(Function() Date.Now > retried)
+            Assert.Empty(shown)
+            Assert.Equal("0", Application.OpenForms.OfType(Of Global.getContentDownload.Form2)().Single().Label2.Text)
+            Assert.False(form.Button1.Enabled)
+        Finally
+            File.WriteAllText(hostsFile, hosts)
+        End Try
+        PumpUntil(Function() shown.Any())
+        Assert.Equal({"Download is done!: Download is done!"}, shown)
+    End Sub
+
+    <Fact>
     Public Sub TestFileFailingOverHttpsIsFetchedOverHttp()
         ' Copies of an earlier run would match even when neither download worked.
         For Each copy In {"downloadtest1.tmp", "downloadtest2.tmp"}
@@ -146,6 +166,8 @@ Public Class Form1Tests
         DownloadWhileFlagged("differ", "Server error in application!")
         Assert.Single(shown)
         Assert.StartsWith("Server error in application!: Server error;", shown(0))
+        Assert.True(form.Button1.Enabled)
+        Assert.False(form.Timer2.Enabled)
         Assert.False(File.Exists(installPath))
     End Sub
 
@@ -153,11 +175,13 @@ Public Class Form1Tests
     Public Sub MissingArchiveShowsTheExceptionsMessage()
         File.Move(archive, archive & ".away")
         Try
-            Download("Download is done!")
+            form.Button1.PerformClick()
+            PumpUntil(Function() shown.Any() AndAlso form.Button1.Enabled)
         Finally
             File.Move(archive & ".away", archive)
         End Try
-        Assert.EndsWith(": The remote server returned an error: (404) Not Found.", shown(0))
+        Assert.EndsWith(": The remote server returned an error: (404) Not Found.", Assert.Single(shown))
+        Assert.False(form.Timer2.Enabled)
         Assert.False(File.Exists(installPath))
     End Sub
 End Class
