@@ -54,7 +54,7 @@ Public Class Form1
                             setValue(1)
                             Dim downloadURL = "https://test.downloads.example/scriptFiles/getContent.zip"
                             setValue(2)
-                            Dim downloadULR_backup = "https://test.downloads.example/scriptFiles/getContent.zip"
+                            Dim downloadURL_backup = "https://test.downloads.example/scriptFiles/getContent.zip"
                             setValue(3)
                             Dim downloadPath = System.IO.Path.GetTempPath & "\getContent.tmp"
                             setValue(4)
@@ -99,11 +99,11 @@ Public Class Form1
                             ' outer Catch.
                             Dim validateTxt1 = My.Computer.FileSystem.ReadAllText(System.IO.Path.GetTempPath & "\downloadtest1.tmp")
                             setValue(13)
-                            Dim validateTx2 = My.Computer.FileSystem.ReadAllText(System.IO.Path.GetTempPath & "\downloadtest2.tmp")
+                            Dim validateTxt2 = My.Computer.FileSystem.ReadAllText(System.IO.Path.GetTempPath & "\downloadtest2.tmp")
                             setValue(14)
                             ' Two downloads of the same test file must match before the archive is
                             ' fetched. A mismatch stops here.
-                            If validateTxt1 = validateTx2 Then
+                            If validateTxt1 = validateTxt2 Then
                                 setValue(15)
                             Else
                                 MsgBox("Server error; Help Email: webmaster@test.downloads.example; Test file=http://test.downloads.example/test or https://test.downloads.example/test; Download getContent.zip=http://test.downloads.example/scriptFiles/getContent.zip or http://test.downloads.example/scriptFiles/getContent.zip", MsgBoxStyle.OkOnly, "Server error in application!")
@@ -114,7 +114,7 @@ Public Class Form1
 
                             setValue(16)
                             Try
-                                My.Computer.Network.DownloadFile(downloadULR_backup, downloadPath)
+                                My.Computer.Network.DownloadFile(downloadURL_backup, downloadPath)
                             Catch ex As Exception
                                 My.Computer.Network.DownloadFile(downloadURL, downloadPath)
                             End Try
