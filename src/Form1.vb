@@ -74,7 +74,6 @@ Public Class Form1
                             setValue(7)
                             Dim server2_connect = My.Computer.Network.Ping("tmp.downloads.example", 500)
                             setValue(8)
-                            Dim validateFile As Boolean = False
                             setValue(9)
                             Try
                                 ' Tries HTTPS first. On any failure both test files are fetched
@@ -91,7 +90,6 @@ Public Class Form1
                                     setValue(11)
                                 End Try
                             Catch ex As Exception
-                                validateFile = False
                             End Try
 
                             setValue(12)
@@ -134,7 +132,7 @@ Public Class Form1
                             End Try
                             setValue(20)
                         Catch ex As Exception
-                            MsgBox(ex.Message.ToString())
+                            MsgBox(ex.Message)
                             Timer2.Stop()
                             Button1.Enabled = True
                             Exit Sub
