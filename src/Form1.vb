@@ -164,7 +164,7 @@ Public Class Form1
         setValue(23)
         MsgBox("Download is done!", MsgBoxStyle.OkOnly, "Download is done!")
 
-        setValue(0)
+        setValue(ProgressBar1.Minimum)
 
     End Sub
 
